@@ -1,0 +1,192 @@
+Imports System.Globalization
+
+Partial Public Class Form1
+    Inherits System.Windows.Forms.Form
+
+#Region " Start-up and login "
+    Private Sub Form1_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+        SRVconnect = 1
+        Call FRM_mappa()
+        MapGrid.DataSource = pMap
+        Call FRM_contatti()
+        ContactsGrid.DataSource = pContacts
+        FutGrid.DataSource = pFutPos
+        Call ReadLocalData()
+        autlogUID = "" : autlogPWD = ""
+        If Autologin.Checked Then
+            autlogUID = UserID.Text : autlogPWD = LaPWD.Text
+        End If
+        WaitForLogin.Visible = False
+        Call MostraStato("0")
+        If Autologin.Checked Then Call EseguiLogin()
+    End Sub
+
+    Private Sub LoginBTN_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles LoginBTN.Click
+        Call EseguiLogin()
+    End Sub
+
+    Private Sub NewAccountBTN_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles NewAccountBTN.Click
+        NewUser = 1
+        Call EseguiLogin()
+        NewUser = 0
+    End Sub
+
+    ''' <summary>
+    ''' Logs in with the typed User ID and Password (for a new user, the service creates the account).
+    ''' </summary>
+    Private Sub EseguiLogin()
+        Dim lSID As String, lVersCorr As String, lVersMin As String
+        Dim lLat, lLon As Double
+        If Trim(UserID.Text) = "" Or LaPWD.Text = "" Then
+            MessageBox.Show("Please type your User ID and Password", APPNAME, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+            Exit Sub
+        End If
+        If SRVconnect <> 1 Then
+            Call NoConnSRV()
+            Exit Sub
+        End If
+        WaitForLogin.Visible = True
+        WaitForLogin.Refresh()
+        Try
+            MG_SRV.S_Login(Trim(UserID.Text), LaPWD.Text, lSID, lLat, lLon, lVersCorr, lVersMin)
+        Catch
+            MessageBox.Show("Server busy, try later", APPNAME, MessageBoxButtons.OK, MessageBoxIcon.Error)
+            Exit Sub
+        Finally
+            WaitForLogin.Visible = False
+        End Try
+        If lSID = "" Then
+            MessageBox.Show("Login failed: wrong User ID or Password", APPNAME, MessageBoxButtons.OK, MessageBoxIcon.Error)
+            Exit Sub
+        End If
+        ' The oldest version the service still accepts must be one this program has been.
+        If Array.IndexOf(VERSIONHISTORY, lVersMin) < 0 Then
+            MessageBox.Show("This version is no longer supported, please install version " & lVersCorr, APPNAME, MessageBoxButtons.OK, MessageBoxIcon.Error)
+            Exit Sub
+        End If
+        If lVersCorr <> VERSIONHISTORY(VERSIONHISTORY.Length - 1) And Array.IndexOf(VERSIONHISTORY, lVersCorr) < 0 Then
+            MessageBox.Show("A new version is available: " & lVersCorr, APPNAME, MessageBoxButtons.OK, MessageBoxIcon.Information)
+        End If
+        UID = Trim(UserID.Text)
+        UIDshow = UID
+        UIDshw.Text = UIDshow
+        pSession = lSID
+        pLAT = lLat
+        pLON = lLon
+        If Autologin.Checked Then
+            autlogUID = UID : autlogPWD = LaPWD.Text
+        Else
+            autlogUID = "" : autlogPWD = ""
+        End If
+        Call WriteLocalData()
+        Call LeggiOpzioni()
+        Call CambiaStato("1")
+        TabControl1.SelectedIndex = 1
+        If NewUser = 1 Then Call ProfiloUtente()
+    End Sub
+
+    ''' <summary>
+    ''' Sends my new status through SetPosizione and shows it.
+    ''' </summary>
+    Private Sub CambiaStato(ByVal Status As String)
+        If SRVconnect <> 1 Then
+            Call NoConnSRV()
+            Exit Sub
+        End If
+        pSetPos.InviaPosizione(Status, pLAT, pLON, TipoPosizione())
+        Call MostraStato(Status)
+    End Sub
+
+    Private Function TipoPosizione() As String
+        If GPSautoposition = 1 Then Return "G"
+        Return "M"
+    End Function
+
+    ''' <summary>
+    ''' pStatus shown by UserStatus and by the one matching IMGst image.
+    ''' </summary>
+    Private Sub MostraStato(ByVal Status As String)
+        Dim lImg() As PictureBox = {IMGst0, IMGst1, IMGst2, IMGst3, IMGst4}
+        Dim lTesti() As String = {"Offline", "Online", "Not avail.", "Call me", "Invisible"}
+        pStatus = Status
+        UserStatus.Text = lTesti(CInt(Status))
+        For i As Integer = 0 To 4
+            lImg(i).Visible = (i = CInt(Status))
+        Next
+    End Sub
+#End Region
+
+#Region " Service answers "
+    Private Sub execContactsQuery()
+        Dim lDati As String
+        If SRVconnect <> 1 Then
+            Call NoConnSRV()
+            Exit Sub
+        End If
+        MG_SRV.S_ContactsQuery(pSession, lDati)
+        Call CaricaUtenti(pContacts, lDati)
+        ContactsGrid.DataSource = pContacts
+    End Sub
+
+    Private Sub execFutPosQuery()
+        Dim lDati As String
+        If SRVconnect <> 1 Then
+            Call NoConnSRV()
+            Exit Sub
+        End If
+        MG_SRV.S_CercaPosPreviste(pSession, lDati)
+        pFutPos.Clear()
+        For Each lRec As String In Record(lDati, 48)
+            pFuRec = pFutPos.NewRow()
+            pFuRec(pFuDtStart) = DataOra(Mid(lRec, 1, 8), Mid(lRec, 9, 4))
+            pFuRec(pFuDtEnd) = DataOra(Mid(lRec, 13, 8), Mid(lRec, 21, 4))
+            pFuRec(pFuLAT) = Val(Mid(lRec, 25, 12))
+            pFuRec(pFuLON) = Val(Mid(lRec, 37, 12))
+            pFutPos.Rows.Add(pFuRec)
+        Next
+        FutGrid.DataSource = pFutPos
+    End Sub
+
+    ''' <summary>
+    ''' Fills the Map or Contacts table from the service's 91-character user records.
+    ''' </summary>
+    Private Sub CaricaUtenti(ByVal Tabella As DataTable, ByVal Dati As String)
+        Tabella.Clear()
+        For Each lRec As String In Record(Dati, 91)
+            Dim lRow As DataRow = Tabella.NewRow()
+            lRow(0) = Trim(Mid(lRec, 1, 10))
+            lRow(1) = Trim(Mid(lRec, 11, 30))
+            lRow(2) = Trim(Mid(lRec, 41, 1))
+            lRow(3) = Trim(Mid(lRec, 42, 1))
+            lRow(4) = Val(Mid(lRec, 43, 12))
+            lRow(5) = Val(Mid(lRec, 55, 12))
+            lRow(6) = Trim(Mid(lRec, 67, 1))
+            lRow(7) = Val(Mid(lRec, 68, 12))
+            lRow(8) = Val(Mid(lRec, 80, 12))
+            Tabella.Rows.Add(lRow)
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' Splits an answer into its fixed-width records.
+    ''' </summary>
+    Private Shared Function Record(ByVal Dati As String, ByVal Lunghezza As Integer) As List(Of String)
+        Dim lLista As New List(Of String)
+        Dim i As Integer = 1
+        Do While Len(Trim(Mid(Dati & "", i))) > 0
+            lLista.Add(Mid(Dati, i, Lunghezza))
+            i = i + Lunghezza
+        Loop
+        Return lLista
+    End Function
+
+    ''' <summary>
+    ''' ddmmyyyy and hhmm as a date, DBNull where the date is all zeros.
+    ''' </summary>
+    Private Shared Function DataOra(ByVal Data As String, ByVal Ora As String) As Object
+        If Val(Data) = 0 Then Return DBNull.Value
+        Return DateTime.ParseExact(Data & Ora, "ddMMyyyyHHmm", CultureInfo.InvariantCulture)
+    End Function
+#End Region
+
+End Class
