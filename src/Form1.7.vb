@@ -82,6 +82,7 @@ Partial Public Class Form1
         Call LeggiOpzioni()
         Call CambiaStato("1")
         TabControl1.SelectedIndex = 1
+        Call AggiornaVicinato()
         If NewUser = 1 Then Call ProfiloUtente()
     End Sub
 
@@ -113,6 +114,126 @@ Partial Public Class Form1
         For i As Integer = 0 To 4
             lImg(i).Visible = (i = CInt(Status))
         Next
+    End Sub
+#End Region
+
+#Region " Start menu, Neighborhood and Options "
+    Private Sub btnRefresh_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnRefresh.Click
+        Call AggiornaVicinato()
+    End Sub
+
+    ''' <summary>
+    ''' The users around me into the Map table; the requests to see my position answered; the
+    ''' positions my contacts sent me added to my favourites.
+    ''' </summary>
+    Private Sub AggiornaVicinato()
+        Dim lDati, lRichieste, lPosizioni As String
+        Dim lOk As Byte
+        If SRVconnect <> 1 Then
+            Call NoConnSRV()
+            Exit Sub
+        End If
+        MG_SRV.S_MainQuery(pSession, lDati, lRichieste, lPosizioni)
+        Call CaricaUtenti(pMap, lDati)
+        MapGrid.DataSource = pMap
+        For Each lRec As String In Record(lRichieste, 41)
+            Dim lDomanda As String = "User " & Trim(Mid(lRec, 11, 30)) & " asks to see your position"
+            If Mid(lRec, 41, 1) = "B" Then lDomanda = lDomanda & " and lets you see theirs"
+            Dim lRisp As DialogResult = MessageBox.Show(lDomanda & ". Do you allow it?", APPNAME, MessageBoxButtons.YesNo, MessageBoxIcon.Question)
+            MG_SRV.S_AggiornaCont(pSession, Trim(Mid(lRec, 1, 10)), If(lRisp = DialogResult.Yes, "A", "D"), "N", lOk)
+        Next
+        Dim lInviate As List(Of String) = Record(lPosizioni, 64)
+        For Each lRec As String In lInviate
+            Call AddFavPos(Trim(Mid(lRec, 11, 30)), Val(Mid(lRec, 41, 12)), Val(Mid(lRec, 53, 12)))
+            MG_SRV.S_CancPosPreferite(pSession, Trim(Mid(lRec, 1, 10)), Trim(Mid(lRec, 11, 30)), lOk)
+        Next
+        If lInviate.Count > 0 Then Call WriteLocalData()
+        Map.Invalidate()
+    End Sub
+
+    Private Sub MenuItem4_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem4.Click
+        TabControl1.SelectedIndex = 1
+        Call AggiornaVicinato()
+    End Sub
+
+    Private Sub MenuItem44_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem44.Click
+        TabControl1.SelectedIndex = 2
+        Map.Invalidate()
+    End Sub
+
+    Private Sub MNUStatus_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MNUOnline.Click, MNUNotAvail.Click, MNUCallMe.Click, MNUInvisible.Click
+        Call CambiaStato(CStr(Array.IndexOf(New MenuItem() {MNUOnline, MNUNotAvail, MNUCallMe, MNUInvisible}, sender) + 1))
+    End Sub
+
+    Private Sub MenuItem53_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem53.Click
+        MenuItem53.Checked = Not MenuItem53.Checked
+        SRVconnect = If(MenuItem53.Checked, 1, 0)
+    End Sub
+
+    ''' <summary>
+    ''' Logout, and Login as user..: the session ends and the Login tab opens.
+    ''' </summary>
+    Private Sub MenuItem7_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem6.Click, MenuItem7.Click
+        If UID <> "" Then Call EseguiLogout()
+        UID = ""
+        UIDshow = ""
+        UIDshw.Text = ""
+        pSession = ""
+        pMap.Clear()
+        pContacts.Clear()
+        pFutPos.Clear()
+        pContacts1st = 0
+        pFutPos1st = 0
+        Call MostraStato("0")
+        TabControl1.SelectedIndex = 0
+    End Sub
+
+    Private Sub MenuItem33_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem33.Click
+        If UID <> "" Then Call EseguiLogout()
+        Call WriteLocalData()
+        Me.Close()
+    End Sub
+
+    Private Sub MenuItem8_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem8.Click
+        If SRVconnect = 1 Then
+            Call ProfiloUtente()
+        Else
+            Call NoConnSRV()
+        End If
+    End Sub
+
+    Private Sub MenuItem10_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem10.Click
+        TabControl1.SelectedIndex = 6
+        Call LeggiOpzioni()
+    End Sub
+
+    Private Sub Aggiorna_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Aggiorna.Click
+        Dim lOk As Byte
+        Dim lUmis As String = If(OPZMeasUnit.SelectedItem = "Miles", "M", "K")
+        If Not IsNumeric(OPZMaxRangeScan.Text) Then
+            MessageBox.Show("Max range scan must be a number", APPNAME, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+            Exit Sub
+        End If
+        If SRVconnect <> 1 Then
+            Call NoConnSRV()
+            Exit Sub
+        End If
+        MG_SRV.S_ScriveOpzioni(pSession, lUmis, CDbl(OPZMaxRangeScan.Text), SiNo(OpzDisconnUSR), SiNo(OpzUnknUSR), SiNo(OpzFriendsUSR), _
+                               SiNo(OpzGPSpos), SiNo(OpzMANpos), SiNo(OpzFUTpos), lOk)
+        If lOk = 1 Then
+            Call Aggiorna_Global_opzioni(lUmis, CDbl(OPZMaxRangeScan.Text))
+            MessageBox.Show("Server updated", APPNAME, MessageBoxButtons.OK, MessageBoxIcon.Information)
+        Else
+            MessageBox.Show("Server busy, retry later", APPNAME, MessageBoxButtons.OK, MessageBoxIcon.Error)
+        End If
+    End Sub
+
+    Private Shared Function SiNo(ByVal Casella As CheckBox) As String
+        Return If(Casella.Checked, "S", "N")
+    End Function
+
+    Private Sub MenuItem52_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem52.Click
+        MessageBox.Show(APPNAME & " version " & VERSIONHISTORY(VERSIONHISTORY.Length - 1), APPNAME, MessageBoxButtons.OK, MessageBoxIcon.Information)
     End Sub
 #End Region
 

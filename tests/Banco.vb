@@ -103,10 +103,23 @@ Public Module Banco
     End Function
 
     ''' <summary>The internal ID of a user, as a search by the logged-in user finds it.</summary>
-    Public Function IntID(ByVal Id As String) As String
+    Public Function IntID(ByVal Id As String, Optional ByVal Sid As String = Nothing) As String
         Dim dati As String
-        Proxy().S_RicercaUtenti(Form1.pSession, Id, "", "", "", "", 0, "", "", "", "", "", "", "", "", "", "", "", "", "", dati)
+        Proxy().S_RicercaUtenti(If(Sid, Form1.pSession), Id, "", "", "", "", 0, "", "", "", "", "", "", "", "", "", "", "", "", "", dati)
         Return Trim(Mid(dati, 1, 10))
+    End Function
+
+    ''' <summary>How many black pixels the Map tab draws.</summary>
+    Public Function Neri(ByVal f As Form1) As Integer
+        Dim bmp As New Drawing.Bitmap(f.Map.Width, f.Map.Height)
+        f.Map.DrawToBitmap(bmp, New Drawing.Rectangle(0, 0, bmp.Width, bmp.Height))
+        Dim n As Integer = 0
+        For x As Integer = 0 To bmp.Width - 1
+            For y As Integer = 0 To bmp.Height - 1
+                If bmp.GetPixel(x, y).R < 60 Then n += 1
+            Next
+        Next
+        Return n
     End Function
 
     Public Function Nuovo(ByVal Prefisso As String) As String
