@@ -119,6 +119,20 @@ Partial Public Class Form1
                 Next itm
             End If
 
+            If FutInArea Then
+                'Le mie posizioni future in zona
+                For itm = 1 To pFutPos.Rows.Count
+                    trlat = (pFutPos.Rows(itm - 1).Item(2) - pLAT) * PI / 180
+                    trlon = (pFutPos.Rows(itm - 1).Item(3) - pLON) * PI / 180
+                    px = (-1 * trlon * Sin(grd)) + (trlat * Cos(grd))
+                    py = (trlon * Cos(grd)) + (trlat * Sin(grd))
+                    posXu = 120 + ((py * 120) / cal)
+                    posYu = 120 - ((px * 120) / cal)
+                    gi.DrawRectangle(blu, CInt(posXu), CInt(posYu), 2, 2)
+                    gi.DrawString(CStr(pFutPos.Rows(itm - 1).Item(0)), cFont, aBrushZ, CSng(posXu + 2), CSng(posYu + 2))
+                Next itm
+            End If
+
         End If
 
         ' These objects are created on every paint, so they are freed on every paint, even when

@@ -237,6 +237,167 @@ Partial Public Class Form1
     End Sub
 #End Region
 
+#Region " Positions menu and favourite positions "
+    Private Sub MenuItem11_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem11.Click
+        If GPSautoposition = 1 Then
+            GPSobj.StopGPS()
+            GPSautoposition = 0
+        Else
+            GPSobj = New Gps()
+            Try
+                GPSobj.StartGPS()
+                GPSautoposition = 1
+            Catch ex As Exception
+                MessageBox.Show("GPS can not be started: " & ex.Message, APPNAME, MessageBoxButtons.OK, MessageBoxIcon.Error)
+            End Try
+        End If
+        MenuItem11.Checked = (GPSautoposition = 1)
+    End Sub
+
+    Private Sub SetGPSPos_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SetGPSPos.Tick
+        Dim lLat, lLon As Double
+        Dim lRis As Byte
+        If GPSautoposition <> 1 Or UID = "" Or SRVconnect <> 1 Then Exit Sub
+        GPSobj.LeggiPos(lLat, lLon, lRis)
+        If lRis = 1 And (lLat <> precLAT Or lLon <> precLON) Then
+            precLAT = lLat
+            precLON = lLon
+            Call InviaMiaPosizione(lLat, lLon, "G")
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' My new position, of type G GPS or M manual, sent through SetPosizione.
+    ''' </summary>
+    Private Sub InviaMiaPosizione(ByVal Lat As Double, ByVal Lon As Double, ByVal Tipo As String)
+        If SRVconnect <> 1 Then
+            Call NoConnSRV()
+            Exit Sub
+        End If
+        pLAT = Lat
+        pLON = Lon
+        pSetPos.InviaPosizione(pStatus, pLAT, pLON, Tipo)
+        Map.Invalidate()
+    End Sub
+
+    Private Sub MenuItem13_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem13.Click
+        Dim lLat As Double = HomeLat, lLon As Double = HomeLon
+        If GPSautoposition = 1 Then Call MenuItem11_Click(sender, e)
+        fupHoF = 0
+        Using f As New FutPos
+            f.ShowDialog()
+        End Using
+        If HomeLat <> lLat Or HomeLon <> lLon Then Call InviaMiaPosizione(HomeLat, HomeLon, "M")
+    End Sub
+
+    Private Sub MenuItem14_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem14.Click
+        TabControl1.SelectedIndex = 4
+    End Sub
+
+    Private Sub MenuItem19_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem19.Click
+        TabControl1.SelectedIndex = 5
+    End Sub
+
+    Private Sub MenuItem15_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem15.Click
+        pRENObj = 2
+        pRENname = ""
+        Using f As New RenCNT
+            f.ShowDialog()
+        End Using
+        If pRENname <> "" Then
+            Call AddFavPos(pRENname, pLAT, pLON)
+            Call WriteLocalData()
+        End If
+    End Sub
+
+    Private Sub MenuItem46_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem46.Click
+        Call ReadPOIFile()
+    End Sub
+
+    Private Sub MenuItem47_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem47.Click
+        Call WritePOIFile()
+    End Sub
+
+    Private Sub MenuItem39_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem39.Click
+        PrefInArea = Not PrefInArea
+        MenuItem39.Checked = PrefInArea
+        Map.Invalidate()
+    End Sub
+
+    Private Sub MenuItem43_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem43.Click
+        FutInArea = Not FutInArea
+        MenuItem43.Checked = FutInArea
+        If FutInArea And pFutPos1st = 0 And UID <> "" Then
+            Call execFutPosQuery()
+            pFutPos1st = 1
+        End If
+        Map.Invalidate()
+    End Sub
+
+    Private Sub FavPosCTX_Popup(ByVal sender As Object, ByVal e As System.EventArgs) Handles FavPosCTX.Popup
+        fpDex = FavPosGrid.Item(FavPosGrid.CurrentCell.RowNumber, 0)
+        fpLAT = FavPosGrid.Item(FavPosGrid.CurrentCell.RowNumber, 1)
+        fpLON = FavPosGrid.Item(FavPosGrid.CurrentCell.RowNumber, 2)
+    End Sub
+
+    Private Sub MenuItem42_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem42.Click
+        pRENObj = 2
+        pRENname = fpDex
+        Using f As New RenCNT
+            f.ShowDialog()
+        End Using
+        FavPosGrid.Item(FavPosGrid.CurrentCell.RowNumber, 0) = pRENname
+        Call WriteLocalData()
+    End Sub
+
+    Private Sub MenuItem38_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem38.Click
+        Call InviaMiaPosizione(fpLAT, fpLON, "M")
+    End Sub
+
+    Private Sub MenuItem40_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem40.Click
+        fupHoF = 3
+        Using f As New FutPos
+            f.ShowDialog()
+        End Using
+        pFutPos1st = 0
+    End Sub
+
+    Private Sub MenuItem37_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem37.Click
+        Dim lOk As Byte
+        If SRVconnect <> 1 Then
+            Call NoConnSRV()
+            Exit Sub
+        End If
+        Dim lNome As String = Trim(InputBox("Send """ & fpDex & """ to which contact?", APPNAME))
+        If lNome = "" Then Exit Sub
+        If pContacts1st = 0 Then
+            Call execContactsQuery()
+            pContacts1st = 1
+        End If
+        Dim lTrovati() As DataRow = pContacts.Select("ID = '" & lNome.Replace("'", "''") & "'")
+        If lTrovati.Length = 0 Then
+            MessageBox.Show(lNome & " is not one of your contacts", APPNAME, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+            Exit Sub
+        End If
+        MG_SRV.S_InviaPosPreferite(pSession, lTrovati(0)(pCoInternalID), fpDex, fpLAT, fpLON, lOk)
+        If lOk = 1 Then
+            MessageBox.Show("Position sent to " & lNome, APPNAME, MessageBoxButtons.OK, MessageBoxIcon.Information)
+        Else
+            MessageBox.Show("Server busy, retry later", APPNAME, MessageBoxButtons.OK, MessageBoxIcon.Error)
+        End If
+    End Sub
+
+    Private Sub MenuItem36_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem36.Click
+        pFaPos.Rows.Remove(CType(FavPosGrid.DataSource, DataView)(FavPosGrid.CurrentCell.RowNumber).Row)
+        Call WriteLocalData()
+    End Sub
+
+    Private Sub MenuItem32_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem32.Click
+        pFaPos.Clear()
+        Call WriteLocalData()
+    End Sub
+#End Region
+
 #Region " Service answers "
     Private Sub execContactsQuery()
         Dim lDati As String

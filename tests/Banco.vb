@@ -26,7 +26,7 @@ Public Module Banco
         If FileLocale IsNot Nothing Then IO.File.WriteAllText("Valtalinloc.dat", FileLocale)
         Messaggi.Clear()
         Azioni.Clear()
-        Form1.UID = "" : Form1.pSession = "" : Form1.GPSautoposition = 0
+        Form1.UID = "" : Form1.pSession = "" : Form1.GPSautoposition = 0 : Form1.PrefInArea = False : Form1.FutInArea = False
         Orologio = New Timer With {.Interval = 50}
         Orologio.Start()
         Form1.MG_SRV.Url = Url
@@ -58,6 +58,22 @@ Public Module Banco
         Return Sub(f)
                    Dim b = Controlli(f).OfType(Of Button)().ToList()
                    Clicca(If(b.FirstOrDefault(Function(x) x.Text.Replace("&", "") = Testo), b(0)))
+               End Sub
+    End Function
+
+    ''' <summary>Answers an open or save file dialog with this path.</summary>
+    Public Function Scegli(ByVal Percorso As String) As Action(Of Form)
+        Return Sub(f)
+                   Controlli(f).OfType(Of ComboBox)().First(Function(c) c.DropDownStyle <> ComboBoxStyle.DropDownList).Text = Percorso
+                   Clicca(Controlli(f).OfType(Of Button)().First(Function(b) b.Text = "Save" Or b.Text = "Open"))
+               End Sub
+    End Function
+
+    ''' <summary>Types this text in an input box and presses OK.</summary>
+    Public Function Scrivi(ByVal Testo As String) As Action(Of Form)
+        Return Sub(f)
+                   Controlli(f).OfType(Of TextBox)().First().Text = Testo
+                   Premi("OK")(f)
                End Sub
     End Function
 
@@ -120,6 +136,21 @@ Public Module Banco
             Next
         Next
         Return n
+    End Function
+
+    ''' <summary>The record of a user in the Neighborhood answer that the session sid gets.</summary>
+    Public Function Vicino(ByVal Sid As String, ByVal Id As String) As String
+        Dim dati As String
+        Proxy().S_MainQuery(Sid, dati, "", "")
+        For i As Integer = 1 To Len(dati) Step 91
+            If Trim(Mid(dati, i + 10, 30)) = Id Then Return Mid(dati, i, 91)
+        Next
+        Return ""
+    End Function
+
+    ''' <summary>A favourite position as a line of the local file.</summary>
+    Public Function Preferito(ByVal Dex As String, ByVal Lat As Double, ByVal Lon As Double) As String
+        Return "1" & Dex.PadRight(30) & CStr(Lat).PadRight(12) & CStr(Lon).PadRight(12) & vbCrLf
     End Function
 
     Public Function Nuovo(ByVal Prefisso As String) As String
