@@ -479,7 +479,7 @@ Partial Public Class Form1
         End If
     End Sub
 
-    Public Shared Sub RichiediAutorizzazione(ByVal UsID As String, ByVal UsRelTyp As String)
+    Public Shared Sub RichiediAutorizzazione(ByVal UsID As String, ByRef UsRelTyp As String)
         Dim lMsgRet As String
         Dim lNewAut As String
         Dim lIdeMesg As Byte

@@ -398,6 +398,202 @@ Partial Public Class Form1
     End Sub
 #End Region
 
+#Region " Contacts, the users' context menu and future positions "
+    Private Sub MenuItem17_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem17.Click
+        If SRVconnect <> 1 Then
+            Call NoConnSRV()
+            Exit Sub
+        End If
+        Using f As New Ricerca
+            f.ShowDialog()
+        End Using
+    End Sub
+
+    Private Sub MenuItem18_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem18.Click
+        TabControl1.SelectedIndex = 3
+    End Sub
+
+    Private Function GrigliaUtenti() As DataGrid
+        If pCTRLxCTXmenu = "C" Then Return ContactsGrid
+        Return MapGrid
+    End Function
+
+    Private Sub ContextUser_Popup(ByVal sender As Object, ByVal e As System.EventArgs) Handles ContextUser.Popup
+        Dim lGriglia As DataGrid = GrigliaUtenti()
+        Dim r As Integer = lGriglia.CurrentCell.RowNumber
+        lUsID = lGriglia.Item(r, 0)
+        fpDex = lGriglia.Item(r, 1)
+        lRelTyp = Trim(lGriglia.Item(r, 2))
+        lConnST = lGriglia.Item(r, 3)
+        fpLAT = lGriglia.Item(r, 4)
+        fpLON = lGriglia.Item(r, 5)
+        ' As in Ricerca: Add only for who is not a contact, Remove and Rename only for contacts,
+        ' Request authorization while it has not been asked for yet.
+        MenuItem26.Enabled = (lRelTyp = "")
+        MenuItem27.Enabled = (lRelTyp <> "")
+        MenuItem29.Enabled = (lRelTyp <> "")
+        MenuItem25.Enabled = (lRelTyp = "" Or lRelTyp = "N")
+    End Sub
+
+    Private Sub MenuItem24_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem24.Click
+        If SRVconnect <> 1 Then
+            Call NoConnSRV()
+            Exit Sub
+        End If
+        UsrProfID = lUsID
+        Using f As New Profile
+            f.ShowDialog()
+        End Using
+    End Sub
+
+    Private Sub MenuItem29_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem29.Click
+        If SRVconnect <> 1 Then
+            Call NoConnSRV()
+            Exit Sub
+        End If
+        pRENObj = 1
+        pRENname = fpDex
+        Using f As New RenCNT
+            f.ShowDialog()
+        End Using
+        GrigliaUtenti.Item(GrigliaUtenti.CurrentCell.RowNumber, 1) = pRENname
+    End Sub
+
+    Private Sub MenuItem26_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem26.Click
+        Call AggiungiUnContatto(lUsID, lRelTyp)
+        If SRVconnect = 1 Then lRelTyp = "N"
+        Call SetCurrUserCTXmenuData()
+    End Sub
+
+    Private Sub MenuItem25_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem25.Click
+        Call RichiediAutorizzazione(lUsID, lRelTyp)
+        Call SetCurrUserCTXmenuData()
+    End Sub
+
+    Private Sub MenuItem27_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem27.Click
+        Call RimuoviUtenteDaContatti(lUsID, lRelTyp)
+        If SRVconnect = 1 Then lRelTyp = ""
+        Call SetCurrUserCTXmenuData()
+    End Sub
+
+    Private Sub MenuItem34_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem34.Click
+        ' Blocking also drops the user from my contacts.
+        Call BloccaSbloccaQuestoUtente(lUsID, 1)
+        If SRVconnect = 1 Then lRelTyp = ""
+        Call SetCurrUserCTXmenuData()
+    End Sub
+
+    Private Sub MenuItem41_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem41.Click
+        Call BloccaSbloccaQuestoUtente(lUsID, 0)
+        Call SetCurrUserCTXmenuData()
+    End Sub
+
+    Private Sub MenuItem28_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem28.Click
+        Dim v(10) As String, lPubblico As String
+        Dim lOk As Byte
+        If SRVconnect <> 1 Then
+            Call NoConnSRV()
+            Exit Sub
+        End If
+        MG_SRV.S_LeggeProfilo(pSession, lUsID, v(0), v(1), v(2), v(3), v(4), v(5), v(6), v(7), v(8), v(9), v(10), lPubblico, lOk)
+        If lOk = 1 Then
+            MessageBox.Show("Home: " & v(5) & vbCrLf & "Office: " & v(6) & vbCrLf & "Mobile: " & v(7) & vbCrLf & "Skype: " & v(8) & vbCrLf & "Messenger: " & v(9), _
+                            fpDex, MessageBoxButtons.OK, MessageBoxIcon.Information)
+        Else
+            MessageBox.Show("This user's profile is not public", APPNAME, MessageBoxButtons.OK, MessageBoxIcon.Information)
+        End If
+    End Sub
+
+    Private Sub MenuItem35_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem35.Click
+        pDirez = GrigliaUtenti.Item(GrigliaUtenti.CurrentCell.RowNumber, 8)
+        TabControl1.SelectedIndex = 2
+        Map.Invalidate()
+    End Sub
+
+    Private Sub MenuItem31_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem31.Click
+        Call AddFavPos(fpDex, fpLAT, fpLON)
+        Call WriteLocalData()
+    End Sub
+
+    Private Sub FutPosCTX_Popup(ByVal sender As Object, ByVal e As System.EventArgs) Handles FutPosCTX.Popup
+        ' On an empty list only the home and a new position can be set.
+        MenuItem50.Enabled = (pFutPos.Rows.Count > 0)
+        MenuItem49.Enabled = (pFutPos.Rows.Count > 0)
+        If pFutPos.Rows.Count = 0 Then Exit Sub
+        Dim r As Integer = FutGrid.CurrentCell.RowNumber
+        fupStartTime = FutGrid.Item(r, 0)
+        fupEndTime = If(IsDBNull(FutGrid.Item(r, 1)), Nothing, FutGrid.Item(r, 1))
+        fupLAT = FutGrid.Item(r, 2)
+        fupLON = FutGrid.Item(r, 3)
+    End Sub
+
+    Private Sub MenuItem51_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem51.Click
+        fupHoF = 0
+        Using f As New FutPos
+            f.ShowDialog()
+        End Using
+    End Sub
+
+    Private Sub MenuItem48_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem48.Click
+        fupHoF = 1
+        fupAdded = 0
+        Using f As New FutPos
+            f.ShowDialog()
+        End Using
+        If fupAdded = 1 Then
+            pFuRec = pFutPos.NewRow()
+            Call MettiPosFutura(pFuRec)
+            pFutPos.Rows.Add(pFuRec)
+        End If
+    End Sub
+
+    Private Sub MenuItem50_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem50.Click
+        Dim lOk As Byte
+        Dim lInizio As DateTime = fupStartTime, lFine As DateTime = fupEndTime
+        Dim lLat As Double = fupLAT, lLon As Double = fupLON
+        fupHoF = 2
+        Using f As New FutPos
+            f.ShowDialog()
+        End Using
+        If fupStartTime = lInizio And fupEndTime = lFine And fupLAT = lLat And fupLON = lLon Then Exit Sub
+        ' Saved: a new start is a new position on the service, so the old one goes.
+        If fupStartTime <> lInizio Then MG_SRV.S_CancPosPreviste(pSession, DataServizio(lInizio), OraServizio(lInizio), lOk)
+        Call MettiPosFutura(pFutPos.Rows(FutGrid.CurrentCell.RowNumber))
+    End Sub
+
+    Private Sub MenuItem49_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem49.Click
+        Dim lOk As Byte
+        If SRVconnect <> 1 Then
+            Call NoConnSRV()
+            Exit Sub
+        End If
+        MG_SRV.S_CancPosPreviste(pSession, DataServizio(fupStartTime), OraServizio(fupStartTime), lOk)
+        If lOk = 1 Then
+            pFutPos.Rows.RemoveAt(FutGrid.CurrentCell.RowNumber)
+        Else
+            MessageBox.Show("Server busy, retry later", APPNAME, MessageBoxButtons.OK, MessageBoxIcon.Error)
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' The future position the FutPos form saved last into a row of the FutPos table.
+    ''' </summary>
+    Private Sub MettiPosFutura(ByVal Riga As DataRow)
+        Riga(pFuDtStart) = fupStartTime
+        Riga(pFuDtEnd) = If(fupEndTime = Nothing, DBNull.Value, CObj(fupEndTime))
+        Riga(pFuLAT) = fupLAT
+        Riga(pFuLON) = fupLON
+    End Sub
+
+    Private Shared Function DataServizio(ByVal Quando As DateTime) As String
+        Return Quando.ToString("ddMMyyyy", CultureInfo.InvariantCulture)
+    End Function
+
+    Private Shared Function OraServizio(ByVal Quando As DateTime) As String
+        Return Quando.ToString("HHmm", CultureInfo.InvariantCulture)
+    End Function
+#End Region
+
 #Region " Service answers "
     Private Sub execContactsQuery()
         Dim lDati As String
