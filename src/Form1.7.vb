@@ -64,7 +64,7 @@ Partial Public Class Form1
             MessageBox.Show("This version is no longer supported, please install version " & lVersCorr, APPNAME, MessageBoxButtons.OK, MessageBoxIcon.Error)
             Exit Sub
         End If
-        If lVersCorr <> VERSIONHISTORY(VERSIONHISTORY.Length - 1) And Array.IndexOf(VERSIONHISTORY, lVersCorr) < 0 Then
+        If Array.IndexOf(VERSIONHISTORY, lVersCorr) < 0 Then
             MessageBox.Show("A new version is available: " & lVersCorr, APPNAME, MessageBoxButtons.OK, MessageBoxIcon.Information)
         End If
         UID = Trim(UserID.Text)

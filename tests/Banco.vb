@@ -21,7 +21,12 @@ Public Module Banco
     ''' <summary>A fresh working folder (with this local file), then Form1 shown, as Sub Main runs it.</summary>
     Public Function Avvia(Optional ByVal FileLocale As String = Nothing) As Form1
         Proxy()
-        If Principale IsNot Nothing Then Principale.Dispose()
+        If Principale IsNot Nothing Then
+            ' A form's timers outlive it: the last form's GPS timer must not tick into this test.
+            Principale.SetGPSPos.Enabled = False
+            Principale.Dispose()
+            Orologio.Dispose()
+        End If
         Environment.CurrentDirectory = IO.Directory.CreateDirectory(IO.Path.Combine(IO.Path.GetTempPath(), Guid.NewGuid().ToString("N"))).FullName
         If FileLocale IsNot Nothing Then IO.File.WriteAllText("Valtalinloc.dat", FileLocale)
         Messaggi.Clear()
