@@ -93,7 +93,7 @@ Public Class AvvioTests
                            p.PrPubblico.Checked = True
                            Clicca(p.SaveBTN)
                        End Sub)
-        f.ProfiloUtente()
+        Clicca(f.MenuItem8)
         Assert.Contains("Profile saved", Messaggi.Last())
         Dim letto As String = Nothing, modificabile As Boolean
         Azioni.Enqueue(Sub(p As Profile)
