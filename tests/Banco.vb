@@ -82,6 +82,14 @@ Public Module Banco
                End Sub
     End Function
 
+    ''' <summary>Types this name in the RenCNT form and presses Ok.</summary>
+    Public Function Rinomina(ByVal Nome As String) As Action(Of Form)
+        Return Sub(r As RenCNT)
+                   r.NewDexCNT.Text = Nome
+                   Clicca(r.BTNOk)
+               End Sub
+    End Function
+
     Public Function Controlli(ByVal c As Control) As IEnumerable(Of Control)
         Return c.Controls.Cast(Of Control).SelectMany(Function(x) {x}.Concat(Controlli(x)))
     End Function

@@ -98,10 +98,7 @@ Public Class ContattiTests
         Clicca(f.MenuItem18)
         Esegui(f, "ContactsGrid_Click")
         Esegui(f, "ContextUser_Popup")
-        Azioni.Enqueue(Sub(r As RenCNT)
-                           r.NewDexCNT.Text = "Best friend"
-                           Clicca(r.BTNOk)
-                       End Sub)
+        Azioni.Enqueue(Rinomina("Best friend"))
         Clicca(f.MenuItem29)
         Assert.Equal("Best friend", Righe(f.ContactsGrid).Single()("ID"))
         Assert.Equal("Best friend", Trim(Mid(Contatti(Form1.pSession), 11, 30)))

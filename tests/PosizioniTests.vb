@@ -59,10 +59,7 @@ Public Class PosizioniTests
         AltroUtente(ego, 12, 13)
         Dim f As Form1 = Avvia()
         Accedi(f, ego)
-        Azioni.Enqueue(Sub(r As RenCNT)
-                           r.NewDexCNT.Text = "Here"
-                           Clicca(r.BTNOk)
-                       End Sub)
+        Azioni.Enqueue(Rinomina("Here"))
         Clicca(f.MenuItem15)
         Assert.Equal("Here@12,13", Preferiti(f))
         Assert.Contains("Here", IO.File.ReadAllText("Valtalinloc.dat"))
@@ -119,10 +116,7 @@ Public Class PosizioniTests
         Dim altro As String = AltroUtente(Nuovo("w"), 61.1, 61.5)
         Esegui(f, "FavPosCTX_Popup")
         Assert.Equal("Old", Form1.fpDex)
-        Azioni.Enqueue(Sub(r As RenCNT)
-                           r.NewDexCNT.Text = "New"
-                           Clicca(r.BTNOk)
-                       End Sub)
+        Azioni.Enqueue(Rinomina("New"))
         Clicca(f.MenuItem42)
         Assert.Equal("New@61,61.5;Other@1,1", Preferiti(f))
         Assert.DoesNotContain("Old", IO.File.ReadAllText("Valtalinloc.dat"))
