@@ -135,7 +135,6 @@ Partial Public Class Form1
         End If
         MG_SRV.S_MainQuery(pSession, lDati, lRichieste, lPosizioni)
         Call CaricaUtenti(pMap, lDati)
-        MapGrid.DataSource = pMap
         For Each lRec As String In Record(lRichieste, 41)
             Dim lDomanda As String = "User " & Trim(Mid(lRec, 11, 30)) & " asks to see your position"
             If Mid(lRec, 41, 1) = "B" Then lDomanda = lDomanda & " and lets you see theirs"
@@ -603,7 +602,6 @@ Partial Public Class Form1
         End If
         MG_SRV.S_ContactsQuery(pSession, lDati)
         Call CaricaUtenti(pContacts, lDati)
-        ContactsGrid.DataSource = pContacts
     End Sub
 
     Private Sub execFutPosQuery()
@@ -622,7 +620,6 @@ Partial Public Class Form1
             pFuRec(pFuLON) = Val(Mid(lRec, 37, 12))
             pFutPos.Rows.Add(pFuRec)
         Next
-        FutGrid.DataSource = pFutPos
     End Sub
 
     ''' <summary>
