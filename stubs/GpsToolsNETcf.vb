@@ -24,13 +24,16 @@ Namespace Global.GpsToolsNETcf
         Public BaudRate As Integer
         Public PortEnabled As Boolean
 
+        ' The port's file, read once from this domain's own configuration file, which Mono's web
+        ' service client can take the place of in ConfigurationManager.AppSettings.
+        Private Shared ReadOnly Porta As System.Configuration.KeyValueConfigurationElement =
+            System.Configuration.ConfigurationManager.OpenMappedExeConfiguration(
+                New System.Configuration.ExeConfigurationFileMap With {.ExeConfigFilename = AppDomain.CurrentDomain.SetupInformation.ConfigurationFile},
+                System.Configuration.ConfigurationUserLevel.None).AppSettings.Settings("GpsNmeaFile")
+
         ' The newest fix read from the port; Nothing while the port is closed or has no valid fix.
         Public Function GetGpsFix(ByVal Age As Integer, ByVal Quality As Integer) As GpsFix
-            ' The setting is read from this domain's own configuration file, which Mono's web
-            ' service client can take the place of in ConfigurationManager.AppSettings.
-            Dim map As New System.Configuration.ExeConfigurationFileMap With {.ExeConfigFilename = AppDomain.CurrentDomain.SetupInformation.ConfigurationFile}
-            Dim setting = System.Configuration.ConfigurationManager.OpenMappedExeConfiguration(map, System.Configuration.ConfigurationUserLevel.None).AppSettings.Settings("GpsNmeaFile")
-            Dim path As String = If(setting Is Nothing, Nothing, setting.Value)
+            Dim path As String = If(Porta Is Nothing, Nothing, Porta.Value)
             If Not PortEnabled OrElse String.IsNullOrEmpty(path) OrElse Not File.Exists(path) Then Return Nothing
             Dim lines() As String = File.ReadAllLines(path)
             For i As Integer = lines.Length - 1 To 0 Step -1
