@@ -461,13 +461,13 @@ Partial Public Class Form1
         'LoginBTN
         '
         Me.LoginBTN.Location = New System.Drawing.Point(40, 128)
-        Me.LoginBTN.Size = New System.Drawing.Size(144, 20)
+        Me.LoginBTN.Size = New System.Drawing.Size(144, 24)
         Me.LoginBTN.Text = "Login"
         '
         'NewAccountBTN
         '
         Me.NewAccountBTN.Location = New System.Drawing.Point(40, 160)
-        Me.NewAccountBTN.Size = New System.Drawing.Size(144, 20)
+        Me.NewAccountBTN.Size = New System.Drawing.Size(144, 24)
         Me.NewAccountBTN.Text = "I need a new account"
         '
         'Autologin
@@ -516,6 +516,7 @@ Partial Public Class Form1
         '
         'MapGrid
         '
+        Me.MapGrid.ReadOnly = True
         Me.MapGrid.ContextMenu = Me.ContextUser
         Me.MapGrid.Size = New System.Drawing.Size(240, 184)
         '
@@ -534,6 +535,7 @@ Partial Public Class Form1
         '
         'ContactsGrid
         '
+        Me.ContactsGrid.ReadOnly = True
         Me.ContactsGrid.ContextMenu = Me.ContextUser
         Me.ContactsGrid.Size = New System.Drawing.Size(240, 224)
         '
@@ -546,6 +548,7 @@ Partial Public Class Form1
         '
         'FavPosGrid
         '
+        Me.FavPosGrid.ReadOnly = True
         Me.FavPosGrid.ContextMenu = Me.FavPosCTX
         Me.FavPosGrid.Size = New System.Drawing.Size(240, 224)
         Me.FavPosGrid.Text = "DataGrid1"
@@ -559,6 +562,7 @@ Partial Public Class Form1
         '
         'FutGrid
         '
+        Me.FutGrid.ReadOnly = True
         Me.FutGrid.ContextMenu = Me.FutPosCTX
         Me.FutGrid.Size = New System.Drawing.Size(240, 224)
         Me.FutGrid.Text = "Future Positions"
@@ -607,7 +611,7 @@ Partial Public Class Form1
         'Aggiorna
         '
         Me.Aggiorna.Location = New System.Drawing.Point(40, 192)
-        Me.Aggiorna.Size = New System.Drawing.Size(144, 20)
+        Me.Aggiorna.Size = New System.Drawing.Size(144, 24)
         Me.Aggiorna.Text = "Update server"
         '
         'OpzFUTpos
@@ -744,6 +748,7 @@ Partial Public Class Form1
         Me.Controls.Add(Me.IMGst1)
         Me.Controls.Add(Me.IMGst0)
         Me.Controls.Add(Me.UserStatus)
+        Me.ClientSize = New System.Drawing.Size(240, 268)
         Me.Menu = Me.MainMenu2
 
     End Sub

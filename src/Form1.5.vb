@@ -315,7 +315,7 @@ Partial Public Class Form1
         Catch
             MessageBox.Show("Local data can not be read:" & LocDataName, Me.APPNAME, MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
-        Me.FavPosGrid.DataSource = New DataView(pFaPos)
+        Me.FavPosGrid.DataSource = New DataView(pFaPos) With {.AllowNew = False}
     End Sub
 
     Private Sub WriteLocalData()
@@ -406,7 +406,7 @@ Partial Public Class Form1
             Catch
                 MessageBox.Show("POI file can not be read:", Me.APPNAME, MessageBoxButtons.OK, MessageBoxIcon.Error)
             End Try
-            Me.FavPosGrid.DataSource = New DataView(pFaPos)
+            Me.FavPosGrid.DataSource = New DataView(pFaPos) With {.AllowNew = False}
             Call WriteLocalData()
         End If
     End Sub
@@ -463,7 +463,7 @@ Partial Public Class Form1
         pFaPoRec(pFaPoLAT) = Lat
         pFaPoRec(pFaPoLON) = Lon
 
-        pFaPos.Rows.Add(pFaPoRec)
+        Call CambiaLista(FavPosGrid, Sub() pFaPos.Rows.Add(pFaPoRec))
     End Sub
 
     Public Shared Sub AggiungiUnContatto(ByVal UsID As String, ByVal UsRelTyp As String)

@@ -11,6 +11,9 @@ Partial Public Class Form1
         Call FRM_contatti()
         ContactsGrid.DataSource = pContacts
         FutGrid.DataSource = pFutPos
+        For Each lTabella As DataTable In New DataTable() {pMap, pContacts, pFutPos}
+            lTabella.DefaultView.AllowNew = False
+        Next
         Call ReadLocalData()
         autlogUID = "" : autlogPWD = ""
         If Autologin.Checked Then
@@ -134,7 +137,7 @@ Partial Public Class Form1
             Exit Sub
         End If
         MG_SRV.S_MainQuery(pSession, lDati, lRichieste, lPosizioni)
-        Call CaricaUtenti(pMap, lDati)
+        Call CambiaLista(MapGrid, Sub() CaricaUtenti(pMap, lDati))
         For Each lRec As String In Record(lRichieste, 41)
             Dim lDomanda As String = "User " & Trim(Mid(lRec, 11, 30)) & " asks to see your position"
             If Mid(lRec, 41, 1) = "B" Then lDomanda = lDomanda & " and lets you see theirs"
@@ -226,6 +229,24 @@ Partial Public Class Form1
             MessageBox.Show("Server busy, retry later", APPNAME, MessageBoxButtons.OK, MessageBoxIcon.Error)
         End If
     End Sub
+
+    ''' <summary>
+    ''' Under Mono a DataGrid with no new row and no row fails on the keys that move its current
+    ''' cell, so such a grid gets no plain keys.
+    ''' </summary>
+    Protected Overrides Function ProcessCmdKey(ByRef msg As Message, ByVal keyData As Keys) As Boolean
+        If (keyData And (Keys.Alt Or Keys.Control)) = 0 And GrigliaVuota(Control.FromChildHandle(msg.HWnd)) Then Return True
+        Return MyBase.ProcessCmdKey(msg, keyData)
+    End Function
+
+    Friend Shared Function GrigliaVuota(ByVal Controllo As Control) As Boolean
+        Do While Controllo IsNot Nothing AndAlso Not TypeOf Controllo Is DataGrid
+            Controllo = Controllo.Parent
+        Loop
+        If Controllo Is Nothing Then Return False
+        Dim lLista As Object = CType(Controllo, DataGrid).DataSource
+        Return lLista Is Nothing OrElse Controllo.BindingContext(lLista).Count = 0
+    End Function
 
     Private Shared Function SiNo(ByVal Casella As CheckBox) As String
         Return If(Casella.Checked, "S", "N")
@@ -334,6 +355,11 @@ Partial Public Class Form1
     End Sub
 
     Private Sub FavPosCTX_Popup(ByVal sender As Object, ByVal e As System.EventArgs) Handles FavPosCTX.Popup
+        ' On an empty list only "Delete all" stays.
+        For Each lVoce As MenuItem In New MenuItem() {MenuItem42, MenuItem38, MenuItem40, MenuItem37, MenuItem36}
+            lVoce.Enabled = (pFaPos.Rows.Count > 0)
+        Next
+        If pFaPos.Rows.Count = 0 Then Exit Sub
         fpDex = FavPosGrid.Item(FavPosGrid.CurrentCell.RowNumber, 0)
         fpLAT = FavPosGrid.Item(FavPosGrid.CurrentCell.RowNumber, 1)
         fpLON = FavPosGrid.Item(FavPosGrid.CurrentCell.RowNumber, 2)
@@ -387,7 +413,8 @@ Partial Public Class Form1
     End Sub
 
     Private Sub MenuItem36_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem36.Click
-        pFaPos.Rows.Remove(CType(FavPosGrid.DataSource, DataView)(FavPosGrid.CurrentCell.RowNumber).Row)
+        Dim lRiga As DataRow = CType(FavPosGrid.DataSource, DataView)(FavPosGrid.CurrentCell.RowNumber).Row
+        Call CambiaLista(FavPosGrid, Sub() pFaPos.Rows.Remove(lRiga))
         Call WriteLocalData()
     End Sub
 
@@ -419,6 +446,11 @@ Partial Public Class Form1
 
     Private Sub ContextUser_Popup(ByVal sender As Object, ByVal e As System.EventArgs) Handles ContextUser.Popup
         Dim lGriglia As DataGrid = GrigliaUtenti()
+        Dim lRighe As Integer = CType(lGriglia.DataSource, DataTable).Rows.Count
+        For Each lVoce As MenuItem In ContextUser.MenuItems
+            lVoce.Enabled = (lRighe > 0)
+        Next
+        If lRighe = 0 Then Exit Sub
         Dim r As Integer = lGriglia.CurrentCell.RowNumber
         lUsID = lGriglia.Item(r, 0)
         fpDex = lGriglia.Item(r, 1)
@@ -542,7 +574,7 @@ Partial Public Class Form1
         If fupAdded = 1 Then
             pFuRec = pFutPos.NewRow()
             Call MettiPosFutura(pFuRec)
-            pFutPos.Rows.Add(pFuRec)
+            Call CambiaLista(FutGrid, Sub() pFutPos.Rows.Add(pFuRec))
         End If
     End Sub
 
@@ -568,7 +600,8 @@ Partial Public Class Form1
         End If
         MG_SRV.S_CancPosPreviste(pSession, DataServizio(fupStartTime), OraServizio(fupStartTime), lOk)
         If lOk = 1 Then
-            pFutPos.Rows.RemoveAt(FutGrid.CurrentCell.RowNumber)
+            Dim r As Integer = FutGrid.CurrentCell.RowNumber
+            Call CambiaLista(FutGrid, Sub() pFutPos.Rows.RemoveAt(r))
         Else
             MessageBox.Show("Server busy, retry later", APPNAME, MessageBoxButtons.OK, MessageBoxIcon.Error)
         End If
@@ -601,7 +634,7 @@ Partial Public Class Form1
             Exit Sub
         End If
         MG_SRV.S_ContactsQuery(pSession, lDati)
-        Call CaricaUtenti(pContacts, lDati)
+        Call CambiaLista(ContactsGrid, Sub() CaricaUtenti(pContacts, lDati))
     End Sub
 
     Private Sub execFutPosQuery()
@@ -611,15 +644,29 @@ Partial Public Class Form1
             Exit Sub
         End If
         MG_SRV.S_CercaPosPreviste(pSession, lDati)
-        pFutPos.Clear()
-        For Each lRec As String In Record(lDati, 48)
-            pFuRec = pFutPos.NewRow()
-            pFuRec(pFuDtStart) = DataOra(Mid(lRec, 1, 8), Mid(lRec, 9, 4))
-            pFuRec(pFuDtEnd) = DataOra(Mid(lRec, 13, 8), Mid(lRec, 21, 4))
-            pFuRec(pFuLAT) = Val(Mid(lRec, 25, 12))
-            pFuRec(pFuLON) = Val(Mid(lRec, 37, 12))
-            pFutPos.Rows.Add(pFuRec)
-        Next
+        Call CambiaLista(FutGrid, Sub()
+            pFutPos.Clear()
+            For Each lRec As String In Record(lDati, 48)
+                pFuRec = pFutPos.NewRow()
+                pFuRec(pFuDtStart) = DataOra(Mid(lRec, 1, 8), Mid(lRec, 9, 4))
+                pFuRec(pFuDtEnd) = DataOra(Mid(lRec, 13, 8), Mid(lRec, 21, 4))
+                pFuRec(pFuLAT) = Val(Mid(lRec, 25, 12))
+                pFuRec(pFuLON) = Val(Mid(lRec, 37, 12))
+                pFutPos.Rows.Add(pFuRec)
+            Next
+        End Sub)
+    End Sub
+
+    ''' <summary>
+    ''' Changes a grid's list while the grid is unbound. Under Mono, a DataGrid with no new row whose
+    ''' list gets its first row while bound shows no rows and no longer moves its current cell, and
+    ''' one whose last row goes keeps that row as its current one.
+    ''' </summary>
+    Private Shared Sub CambiaLista(ByVal Griglia As DataGrid, ByVal Cambio As Action)
+        Dim lLista As Object = Griglia.DataSource
+        Griglia.DataSource = Nothing
+        Cambio()
+        Griglia.DataSource = lLista
     End Sub
 
     ''' <summary>

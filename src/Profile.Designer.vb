@@ -39,7 +39,7 @@ Partial Public Class Profile
         'SaveBTN
         '
         Me.SaveBTN.Location = New System.Drawing.Point(72, 274)
-        Me.SaveBTN.Size = New System.Drawing.Size(96, 20)
+        Me.SaveBTN.Size = New System.Drawing.Size(96, 24)
         Me.SaveBTN.Text = "Save profile"
         '
         'MainMenu1

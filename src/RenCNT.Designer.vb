@@ -47,7 +47,7 @@ Partial Class RenCNT
         'BTNOk
         '
         Me.BTNOk.Location = New System.Drawing.Point(80, 88)
-        Me.BTNOk.Size = New System.Drawing.Size(64, 20)
+        Me.BTNOk.Size = New System.Drawing.Size(64, 24)
         Me.BTNOk.Text = "Ok"
         '
         'MainMenu1

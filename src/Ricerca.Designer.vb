@@ -144,6 +144,7 @@ Partial Public Class Ricerca
         Me.Label2.Location = New System.Drawing.Point(8, 8)
         Me.Label2.Size = New System.Drawing.Size(216, 20)
         Me.Label2.Text = "Search results"
+        Me.ResultGrid.ReadOnly = True
         Me.ResultGrid.ContextMenu = Me.ContextMenu1
         Me.ResultGrid.Location = New System.Drawing.Point(0, 32)
         Me.ResultGrid.Size = New System.Drawing.Size(240, 208)

@@ -15,6 +15,8 @@ Public Class Ricerca
 
         'This call is required by the Windows Form Designer.
         InitializeComponent()
+        ' Bound from the start: under Mono an unbound DataGrid that loses the focus fails.
+        ResultGrid.DataSource = New DataView(pRes) With {.AllowNew = False}
     End Sub
 
     Dim pDatiRic As New DataSet("DatiRic")
@@ -42,6 +44,8 @@ Public Class Ricerca
         Dim lStepX As String
 
         'svuoto il dataset dei risultati della ricerca
+        ' Unbound while it changes, as Form1.CambiaLista does.
+        ResultGrid.DataSource = Nothing
         pRes.Clear()
 
         If Tipo = 1 Then
@@ -90,7 +94,7 @@ Public Class Ricerca
             End If
         Loop
 
-        ResultGrid.DataSource = New DataView(pRes)
+        ResultGrid.DataSource = New DataView(pRes) With {.AllowNew = False}
         ' Index 2 is the Results page, the third page added to the tab control.
         TabCRic.SelectedIndex = 2
 
@@ -101,6 +105,10 @@ Public Class Ricerca
     ''' grid row, so the grid is updated without searching again.
     ''' </summary>
     Private Sub ContextMNU_Popup(ByVal sender As Object, ByVal e As System.EventArgs) Handles ContextMenu1.Popup
+        For Each lVoce As MenuItem In ContextMenu1.MenuItems
+            lVoce.Enabled = (pRes.Rows.Count > 0)
+        Next
+        If pRes.Rows.Count = 0 Then Exit Sub
         ' The column indexes follow the order in which the columns are added in the constructor (0
         ' IntID, 4 Conn, 5 Rel, 6 MyAuth, 7 Blocked), so reordering those columns breaks this
         ' handler and the menu handlers.
@@ -135,6 +143,12 @@ Public Class Ricerca
         End If
 
     End Sub
+
+    ' As in Form1: no plain keys for an empty grid.
+    Protected Overrides Function ProcessCmdKey(ByRef msg As Message, ByVal keyData As Keys) As Boolean
+        If (keyData And (Keys.Alt Or Keys.Control)) = 0 And Form1.GrigliaVuota(Control.FromChildHandle(msg.HWnd)) Then Return True
+        Return MyBase.ProcessCmdKey(msg, keyData)
+    End Function
 
     Private Sub MenuItem4_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem4.Click
         MessageBox.Show(lUsID, Form1.APPNAME)
