@@ -301,13 +301,11 @@ Partial Public Class Form1
     End Sub
 
     Private Sub MenuItem13_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem13.Click
-        Dim lLat As Double = HomeLat, lLon As Double = HomeLon
         If GPSautoposition = 1 Then Call MenuItem11_Click(sender, e)
         fupHoF = 0
         Using f As New FutPos
-            f.ShowDialog()
+            If f.ShowDialog() = DialogResult.OK Then Call InviaMiaPosizione(HomeLat, HomeLon, "M")
         End Using
-        If HomeLat <> lLat Or HomeLon <> lLon Then Call InviaMiaPosizione(HomeLat, HomeLon, "M")
     End Sub
 
     Private Sub MenuItem14_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem14.Click

@@ -90,7 +90,7 @@ Partial Public Class FutPos
                     Form1.HomeLat = lalat
                     Form1.HomeLon = lallon
 
-                    Me.Close()
+                    Me.DialogResult = DialogResult.OK
                     Exit Sub
                 Else
 

@@ -40,7 +40,7 @@ Public Class PosizioniTests
     <Fact>
     Public Sub ManualPositionIsSentAsMyManualPosition()
         Dim ego As String = Nuovo("h")
-        Dim f As Form1 = Avvia()
+        Dim f As Form1 = Avvia(Preferito("Near", 50.05, 7.1))
         Accedi(f, ego)
         Dim altro As String = AltroUtente(Nuovo("w"), 50.1, 7)
         Azioni.Enqueue(Sub(p As FutPos)
@@ -51,6 +51,15 @@ Public Class PosizioniTests
         Clicca(f.MenuItem13)
         Assert.Equal(7.25, Form1.pLON)
         Assert.Equal("50.00000    7.25000     M", Mid(Vicino(altro, ego), 43, 25))
+        Esegui(f, "FavPosCTX_Popup")
+        Clicca(f.MenuItem38)
+        Azioni.Enqueue(Sub(p As FutPos) Clicca(p.OkBTN))
+        Clicca(f.MenuItem13)
+        Assert.Equal("50.00000    7.25000     M", Mid(Vicino(altro, ego), 43, 25))
+        Clicca(f.MenuItem38)
+        Azioni.Enqueue(Sub(p As FutPos) Clicca(p.MenuItem1))
+        Clicca(f.MenuItem13)
+        Assert.Equal("50.05000    7.10000     M", Mid(Vicino(altro, ego), 43, 25))
     End Sub
 
     <Fact>
