@@ -235,17 +235,22 @@ Partial Public Class Form1
     ''' cell, so such a grid gets no plain keys.
     ''' </summary>
     Protected Overrides Function ProcessCmdKey(ByRef msg As Message, ByVal keyData As Keys) As Boolean
-        If (keyData And (Keys.Alt Or Keys.Control)) = 0 And GrigliaVuota(Control.FromChildHandle(msg.HWnd)) Then Return True
+        If TastoPerGrigliaVuota(msg, keyData) Then Return True
         Return MyBase.ProcessCmdKey(msg, keyData)
     End Function
 
-    Friend Shared Function GrigliaVuota(ByVal Controllo As Control) As Boolean
-        Do While Controllo IsNot Nothing AndAlso Not TypeOf Controllo Is DataGrid
-            Controllo = Controllo.Parent
+    ''' <summary>
+    ''' A key with no Alt or Ctrl for a DataGrid, or a control inside one, whose list has no row.
+    ''' </summary>
+    Friend Shared Function TastoPerGrigliaVuota(ByVal msg As Message, ByVal keyData As Keys) As Boolean
+        If (keyData And (Keys.Alt Or Keys.Control)) <> 0 Then Return False
+        Dim lControllo As Control = Control.FromChildHandle(msg.HWnd)
+        Do While lControllo IsNot Nothing AndAlso Not TypeOf lControllo Is DataGrid
+            lControllo = lControllo.Parent
         Loop
-        If Controllo Is Nothing Then Return False
-        Dim lLista As Object = CType(Controllo, DataGrid).DataSource
-        Return lLista Is Nothing OrElse Controllo.BindingContext(lLista).Count = 0
+        If lControllo Is Nothing Then Return False
+        Dim lLista As Object = CType(lControllo, DataGrid).DataSource
+        Return lLista Is Nothing OrElse lControllo.BindingContext(lLista).Count = 0
     End Function
 
     Private Shared Function SiNo(ByVal Casella As CheckBox) As String

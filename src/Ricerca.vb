@@ -146,7 +146,7 @@ Public Class Ricerca
 
     ' As in Form1: no plain keys for an empty grid.
     Protected Overrides Function ProcessCmdKey(ByRef msg As Message, ByVal keyData As Keys) As Boolean
-        If (keyData And (Keys.Alt Or Keys.Control)) = 0 And Form1.GrigliaVuota(Control.FromChildHandle(msg.HWnd)) Then Return True
+        If Form1.TastoPerGrigliaVuota(msg, keyData) Then Return True
         Return MyBase.ProcessCmdKey(msg, keyData)
     End Function
 
