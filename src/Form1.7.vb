@@ -667,9 +667,23 @@ Partial Public Class Form1
     ''' </summary>
     Private Shared Sub CambiaLista(ByVal Griglia As DataGrid, ByVal Cambio As Action)
         Dim lLista As Object = Griglia.DataSource
-        Griglia.DataSource = Nothing
+        Call Slega(Griglia)
         Cambio()
         Griglia.DataSource = lLista
+    End Sub
+
+    ''' <summary>
+    ''' Unbinds a grid, dropping its selected rows first: under Mono a DataGrid keeps the indexes of its
+    ''' selected rows across a change of its DataSource, and fails at the next click on one past its
+    ''' new last row.
+    ''' </summary>
+    Friend Shared Sub Slega(ByVal Griglia As DataGrid)
+        If Griglia.DataSource IsNot Nothing Then
+            For i As Integer = 0 To Griglia.BindingContext(Griglia.DataSource).Count - 1
+                If Griglia.IsSelected(i) Then Griglia.UnSelect(i)
+            Next
+        End If
+        Griglia.DataSource = Nothing
     End Sub
 
     ''' <summary>

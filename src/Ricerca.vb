@@ -45,7 +45,7 @@ Public Class Ricerca
 
         'svuoto il dataset dei risultati della ricerca
         ' Unbound while it changes, as Form1.CambiaLista does.
-        ResultGrid.DataSource = Nothing
+        Call Form1.Slega(ResultGrid)
         pRes.Clear()
 
         If Tipo = 1 Then

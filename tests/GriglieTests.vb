@@ -1,5 +1,15 @@
 ' The main window's grids: display lists, whose popups read a row only where there is one.
+Imports System.Reflection
+
 Public Class GriglieTests
+
+    ''' <summary>Presses the mouse on a row's header, as a user's click does.</summary>
+    Private Sub PremiIntestazione(ByVal g As DataGrid, ByVal Riga As Integer)
+        Dim r As Drawing.Rectangle = g.GetCellBounds(Riga, 0)
+        Dim e As New MouseEventArgs(MouseButtons.Left, 1, r.Left - g.RowHeaderWidth \ 2, r.Top + r.Height \ 2, 0)
+        GetType(DataGrid).GetMethod("OnMouseDown", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(g, {e})
+        Application.DoEvents()
+    End Sub
 
     <Fact>
     Public Sub PopupsOfEmptyGridsLeaveTheirRowItemsDisabled()
@@ -62,6 +72,45 @@ Public Class GriglieTests
         Clicca(f.MenuItem44)
         Assert.Equal(1, CType(f.FutGrid.DataSource, DataTable).Rows.Count)
         Assert.True(Neri(f) > 0)
+    End Sub
+
+    <Fact>
+    Public Sub AFavouriteSelectedByItsHeaderThenDeletedLeavesNoSelectionBehind()
+        Dim f As Form1 = Avvia(Preferito("One", 1, 1) & Preferito("Two", 2, 2))
+        Clicca(f.MenuItem14)
+        PremiIntestazione(f.FavPosGrid, 1)
+        Assert.True(f.FavPosGrid.IsSelected(1))
+        Esegui(f, "FavPosCTX_Popup")
+        Clicca(f.MenuItem36)
+        PremiIntestazione(f.FavPosGrid, 0)
+        Assert.Equal(0, f.FavPosGrid.CurrentRowIndex)
+    End Sub
+
+    <Fact>
+    Public Sub AResultSelectedByItsHeaderThenDroppedByANewSearchLeavesNoSelectionBehind()
+        Dim prefisso As String = Nuovo("s"), primo As String = prefisso & "a"
+        AltroUtente(primo, 0, 0)
+        AltroUtente(prefisso & "b", 0, 0)
+        Dim f As Form1 = Avvia()
+        Accedi(f, Nuovo("r"))
+        Dim scelto As Boolean, corrente As Integer = -1
+        Azioni.Enqueue(Sub(r As Ricerca)
+                           Try
+                               r.UserID.Text = prefisso
+                               Clicca(r.FindBTN)
+                               PremiIntestazione(r.ResultGrid, 1)
+                               scelto = r.ResultGrid.IsSelected(1)
+                               r.UserID.Text = primo
+                               Clicca(r.FindBTN)
+                               PremiIntestazione(r.ResultGrid, 0)
+                               corrente = r.ResultGrid.CurrentRowIndex
+                           Finally
+                               r.Close()
+                           End Try
+                       End Sub)
+        Clicca(f.MenuItem17)
+        Assert.True(scelto)
+        Assert.Equal(0, corrente)
     End Sub
 
 End Class
