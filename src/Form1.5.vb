@@ -81,6 +81,7 @@ Partial Public Class Form1
                     lMessaggio = "Server busy, your local preferences has been resetted to default"
                     MessageBox.Show(lMessaggio, APPNAME, MessageBoxButtons.OK, MessageBoxIcon.Information)
                     Me.OPZMeasUnit.SelectedItem = "Km"
+                    Me.pUmis = "K"
                     Me.pRange = 200
                     Me.OPZMaxRangeScan.Text = CStr(Me.pRange)
                     Me.OpzDisconnUSR.CheckState = CheckState.Checked
@@ -296,7 +297,7 @@ Partial Public Class Form1
                 Select Case Mid(lInputLine, 1, 1)
                     Case "0" 'User/password
                         Me.UserID.Text = Trim(Mid(lInputLine, 2, 10))
-                        Me.LaPWD.Text = Trim(Mid(lInputLine, 12, 10))
+                        Me.LaPWD.Text = PasswordInChiaro(Mid(lInputLine, 12))
                         If Me.UserID.Text <> "" And Me.LaPWD.Text <> "" Then
                             Autologin.CheckState = CheckState.Checked
                         End If
@@ -309,11 +310,12 @@ Partial Public Class Form1
 
             Loop Until lInputLine Is Nothing
 
-            SI.Close()
         Catch fnf
             'SuppongoChe mi metto anche la riga 0 sullo schermo di setup
         Catch
             MessageBox.Show("Local data can not be read:" & LocDataName, Me.APPNAME, MessageBoxButtons.OK, MessageBoxIcon.Error)
+        Finally
+            If SI IsNot Nothing Then SI.Close()
         End Try
         Me.FavPosGrid.DataSource = New DataView(pFaPos) With {.AllowNew = False}
     End Sub
@@ -326,18 +328,33 @@ Partial Public Class Form1
 
         Try
             SO = New IO.StreamWriter(LocDataName)
-            lOutputLine = "0" & Me.autlogUID.PadRight(10) & Me.autlogPWD.PadRight(10)
+            lOutputLine = "0" & Me.autlogUID.PadRight(10) & PasswordCifrata(Me.autlogPWD)
             SO.WriteLine(lOutputLine)
 
             For c = 1 To pFaPos.Rows.Count
                 lOutputLine = "1" & Mid(CStr(Me.FavPosGrid.Item(c - 1, 0)), 1, 30).PadRight(30) & CStr(Me.FavPosGrid.Item(c - 1, 1)).PadRight(12) & CStr(Me.FavPosGrid.Item(c - 1, 2)).PadRight(12)
                 SO.WriteLine(lOutputLine)
             Next
-            SO.Close()
         Catch ex As Exception
             MessageBox.Show("Local data can not be written:" & LocDataName, Me.APPNAME, MessageBoxButtons.OK, MessageBoxIcon.Error)
+        Finally
+            If SO IsNot Nothing Then SO.Close()
         End Try
     End Sub
+
+    Private Shared Function PasswordCifrata(ByVal Pwd As String) As String
+        'La password salvata, cifrata per questo utente della macchina (DPAPI), in Base64
+        Return Convert.ToBase64String(System.Security.Cryptography.ProtectedData.Protect(System.Text.Encoding.UTF8.GetBytes(Pwd), Nothing, System.Security.Cryptography.DataProtectionScope.CurrentUser))
+    End Function
+
+    Private Shared Function PasswordInChiaro(ByVal Campo As String) As String
+        Try
+            Return System.Text.Encoding.UTF8.GetString(System.Security.Cryptography.ProtectedData.Unprotect(Convert.FromBase64String(Campo), Nothing, System.Security.Cryptography.DataProtectionScope.CurrentUser))
+        Catch
+            'Un file scritto prima della cifratura ha la password in chiaro, su 10 caratteri
+            Return Trim(Mid(Campo, 1, 10))
+        End Try
+    End Function
 
     Private Sub ReadPOIFile()
         Dim lDex As String
@@ -357,7 +374,7 @@ Partial Public Class Form1
         If ofile.ShowDialog() = DialogResult.OK Then
             Try
                 inputStream = New IO.FileStream(ofile.FileName, IO.FileMode.Open)
-                downstream = New IO.BinaryReader(inputStream)
+                downstream = New IO.BinaryReader(inputStream, System.Text.Encoding.GetEncoding(1252))
                 TotIns = 0
                 downstream.BaseStream.Seek(0, IO.SeekOrigin.Begin)
                 While downstream.BaseStream.Position < downstream.BaseStream.Length
@@ -399,12 +416,13 @@ Partial Public Class Form1
                             Exit While
                     End Select
                 End While
-                downstream.Close()
-                inputStream.Close()
             Catch fnf As System.IO.FileNotFoundException
                 MessageBox.Show("POI file does not exist:", Me.APPNAME, MessageBoxButtons.OK, MessageBoxIcon.Error)
             Catch
                 MessageBox.Show("POI file can not be read:", Me.APPNAME, MessageBoxButtons.OK, MessageBoxIcon.Error)
+            Finally
+                If downstream IsNot Nothing Then downstream.Close()
+                If inputStream IsNot Nothing Then inputStream.Close()
             End Try
             Me.FavPosGrid.DataSource = New DataView(pFaPos) With {.AllowNew = False}
             Call WriteLocalData()
@@ -429,7 +447,8 @@ Partial Public Class Form1
         If ofile.ShowDialog() = DialogResult.OK Then
             Try
                 outputStream = New IO.FileStream(ofile.FileName, IO.FileMode.Create)
-                downstream = New IO.BinaryWriter(outputStream)
+                'Una descrizione scritta un byte per carattere (Windows-1252), come conta efff_dex_str_len
+                downstream = New IO.BinaryWriter(outputStream, System.Text.Encoding.GetEncoding(1252))
                 For rec_index = 1 To pFaPos.Rows.Count
                     lDex = Trim(Mid(CStr(Me.FavPosGrid.Item(rec_index - 1, 0)), 1, 30))
                     efff_dex_str_len = 13 + Len(lDex)
@@ -448,10 +467,11 @@ Partial Public Class Form1
                         downstream.Write(char_)
                     Next str_len
                 Next rec_index
-                downstream.Close()
-                outputStream.Close()
             Catch e As Exception
                 MessageBox.Show("Local data can not be written:" & ofile.FileName, Me.APPNAME, MessageBoxButtons.OK, MessageBoxIcon.Error)
+            Finally
+                If downstream IsNot Nothing Then downstream.Close()
+                If outputStream IsNot Nothing Then outputStream.Close()
             End Try
         End If
     End Sub

@@ -43,14 +43,15 @@ Partial Public Class Form1
             gi.DrawLine(gri, 210, 5, 237, 5) 'Scala
             Dim sc As String
             Dim cal As Double
+            ' cal is the search range (in the user's unit, pUmis) as an angle in radians, with
+            ' 6368 km as the earth radius. That angle is scaled to 120 px, half of the 240 px map.
+            ' Example: pRange 10 km gives cal ≈ 0.00157 rad, and a user 0.045° ahead lands 60 px
+            ' from the centre.
             If pUmis = "M" Then
-                sc = (pRange / 1.609).ToString("F") & "mi"
-                cal = ((pRange / 1.609) / 6368)
+                sc = pRange.ToString("F") & "mi"
+                cal = ((pRange * 1.609) / 6368)
             Else
                 sc = pRange.ToString("F") & "km"
-                ' cal is the search range as an angle in radians, with 6368 km as the earth
-                ' radius. That angle is scaled to 120 px, half of the 240 px map. Example: pRange
-                ' 10 gives cal ≈ 0.00157 rad, and a user 0.045° ahead lands 60 px from the centre.
                 cal = (pRange / 6368)
             End If
             gi.DrawString(sc, cFont, aBrushG, 165, 0)

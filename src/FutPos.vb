@@ -33,7 +33,7 @@ Partial Public Class FutPos
 			DtStart.Visible = True
 			DtEnd.Visible = True
 			HomeLBL.Visible = False
-			FutPosLBL.Visible = False
+			FutPosLBL.Visible = True
 
 			If Form1.fupHoF = 2 Then
 
@@ -72,6 +72,10 @@ Partial Public Class FutPos
 
         If Form1.SRVconnect = 1 Then 'Se siamo connessi al server
 
+            If Not IsNumeric(LAT.Text) Or Not IsNumeric(LON.Text) Then
+                MessageBox.Show("Latitude and longitude must be numbers")
+                Exit Sub
+            End If
             lalat = CDbl(LAT.Text)
             lallon = CDbl(LON.Text)
 

@@ -23,7 +23,7 @@ Public Class AvvioTests
         Assert.Equal("", Form1.pSession)
         Dim id As String = Nuovo("b")
         f.Autologin.Checked = True
-        Accedi(f, id, "pw1")
+        Accedi(f, id, "pw-1")
         Assert.Equal(id, Form1.UID)
         Assert.Equal(id, f.UIDshw.Text)
         Assert.NotEqual("", Form1.pSession)
@@ -34,7 +34,12 @@ Public Class AvvioTests
         Assert.Equal("Km", f.OPZMeasUnit.SelectedItem)
         Assert.Equal("200", f.OPZMaxRangeScan.Text)
         Assert.Equal(1, f.TabControl1.SelectedIndex)
-        Assert.StartsWith("0" & id.PadRight(10) & "pw1", IO.File.ReadAllLines("Valtalinloc.dat")(0))
+        ' The password is saved encrypted, and the next start still logs in with it.
+        Dim locale As String = IO.File.ReadAllText("Valtalinloc.dat")
+        Assert.StartsWith("0" & id.PadRight(10), locale)
+        Assert.DoesNotContain("pw-1", locale)
+        Avvia(locale)
+        Assert.Equal(id, Form1.UID)
     End Sub
 
     <Fact>

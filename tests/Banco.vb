@@ -31,7 +31,7 @@ Public Module Banco
         If FileLocale IsNot Nothing Then IO.File.WriteAllText("Valtalinloc.dat", FileLocale)
         Messaggi.Clear()
         Azioni.Clear()
-        Form1.UID = "" : Form1.pSession = "" : Form1.GPSautoposition = 0 : Form1.PrefInArea = False : Form1.FutInArea = False
+        Form1.UID = "" : Form1.pSession = "" : Form1.GPSautoposition = 0 : Form1.PrefInArea = False : Form1.FutInArea = False : Form1.pDirez = 0
         Orologio = New Timer With {.Interval = 50}
         Orologio.Start()
         Form1.MG_SRV.Url = Url
@@ -138,10 +138,16 @@ Public Module Banco
         Return Trim(Mid(dati, 1, 10))
     End Function
 
-    ''' <summary>How many black pixels the Map tab draws.</summary>
-    Public Function Neri(ByVal f As Form1) As Integer
+    ''' <summary>What the Map tab draws.</summary>
+    Public Function Mappa(ByVal f As Form1) As Drawing.Bitmap
         Dim bmp As New Drawing.Bitmap(f.Map.Width, f.Map.Height)
         f.Map.DrawToBitmap(bmp, New Drawing.Rectangle(0, 0, bmp.Width, bmp.Height))
+        Return bmp
+    End Function
+
+    ''' <summary>How many black pixels the Map tab draws.</summary>
+    Public Function Neri(ByVal f As Form1) As Integer
+        Dim bmp As Drawing.Bitmap = Mappa(f)
         Dim n As Integer = 0
         For x As Integer = 0 To bmp.Width - 1
             For y As Integer = 0 To bmp.Height - 1

@@ -150,12 +150,14 @@ Public Class ContattiTests
         Assert.Equal(12, Form1.HomeLon)
         Dim posizioni As String
         Azioni.Enqueue(Sub(p As FutPos)
+                           Clicca(p.OkBTN)
                            p.LAT.Text = "44.5"
                            p.LON.Text = "12.5"
                            Clicca(p.OkBTN)
                            p.Close()
                        End Sub)
         Clicca(f.MenuItem48)
+        Assert.Contains("must be numbers", Messaggi(Messaggi.Count - 2))
         Assert.Contains("You MUST specify a start date", Messaggi.Last())
         Assert.Empty(Righe(f.FutGrid))
         Azioni.Enqueue(Sub(p As FutPos)

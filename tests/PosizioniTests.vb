@@ -78,14 +78,17 @@ Public Class PosizioniTests
 
     <Fact>
     Public Sub PoiExportThenImportGivesTheSameFavouritesBackAndANonPoiFileIsTold()
-        Dim f As Form1 = Avvia(Preferito("Duomo", 45.46416, 9.19199) & Preferito("Arena", 45.43899, 10.99426))
+        Dim f As Form1 = Avvia(Preferito("Caffè", 45.46416, 9.19199) & Preferito("Arena", 45.43899, 10.99426))
         Dim poi As String = IO.Path.GetFullPath("fav.ov2"), testo As String = IO.Path.GetFullPath("note.txt")
         Azioni.Enqueue(Scegli(poi))
         Clicca(f.MenuItem47)
+        ' A record's length counts its bytes: the second record starts where the first one's says.
+        Dim b As Byte() = IO.File.ReadAllBytes(poi)
+        Assert.Equal(2, b(BitConverter.ToInt32(b, 1)))
         f = Avvia()
         Azioni.Enqueue(Scegli(poi))
         Clicca(f.MenuItem46)
-        Assert.Equal("Duomo@45.46416,9.19199;Arena@45.43899,10.99426", Preferiti(f))
+        Assert.Equal("Caffè@45.46416,9.19199;Arena@45.43899,10.99426", Preferiti(f))
         Assert.Contains("Arena", IO.File.ReadAllText("Valtalinloc.dat"))
         IO.File.WriteAllText(testo, "not a POI file")
         Azioni.Enqueue(Scegli(testo))
@@ -171,7 +174,7 @@ Public Class PosizioniTests
         f.FavPosGrid.CurrentCell = New DataGridCell(1, 0)
         Clicca(f.MenuItem36)
         Assert.Equal("A@1,1;C@3,3", Preferiti(f))
-        Assert.DoesNotContain("B", IO.File.ReadAllText("Valtalinloc.dat").Substring(1))
+        Assert.DoesNotContain("1B ", IO.File.ReadAllText("Valtalinloc.dat"))
         Clicca(f.MenuItem32)
         Assert.Equal("", Preferiti(f))
         Assert.Single(IO.File.ReadAllLines("Valtalinloc.dat"))

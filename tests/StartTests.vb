@@ -52,6 +52,14 @@ Public Class StartTests
         Assert.Contains(vicino, Utenti(f))
         Clicca(f.MenuItem44)
         Assert.True(Neri(f) > vuota)
+        ' In miles: a user 5 mi north of me, with a range of 10 mi, is drawn 60 px above the centre.
+        f.OPZMeasUnit.SelectedItem = "Miles"
+        f.OPZMaxRangeScan.Text = "10"
+        Clicca(f.Aggiorna)
+        AltroUtente(Nuovo("n"), 20 + 5 * 1.609 / 6368 * 180 / Math.PI, 20)
+        Clicca(f.MenuItem4)
+        Clicca(f.MenuItem44)
+        Assert.True(Mappa(f).GetPixel(121, 60).R < 60)
     End Sub
 
     <Fact>

@@ -18,7 +18,7 @@ Namespace org.valtalin.service
         
         Public Sub New()
             MyBase.New
-            Me.Url = "http://service.example/ME/SERVICE.DLL"
+            Me.Url = "https://service.example/ME/SERVICE.DLL"
         End Sub
         
         <System.Web.Services.Protocols.SoapRpcMethodAttribute("13C2730213C2630263C2530263C2430213C23302F2D2F2569756D4A3360727", RequestNamespace:="urn:ValtalinSpace.ValtalinPC.Valtalin", ResponseNamespace:="urn:ValtalinSpace.ValtalinPC.Valtalin")>  _
