@@ -14,68 +14,67 @@ Partial Public Class Form1
     Private Sub LeggiOpzioni()
         '>> mi connetto al server, leggo e aggiorno le opzioni
         Dim lMessaggio As String
-        Dim lOut1 As String
-        Dim lOut2 As Double
-        Dim lOutstr2 As String
-        Dim lOutstr3 As String
-        Dim lOutstr4 As String
-        Dim lOutstr5 As String
-        Dim lOutstr6 As String
-        Dim lOutstr7 As String
+        Dim lUmis As String
+        Dim lRange As Double
+        Dim lDisconnUsr As String
+        Dim lGpsPos As String
+        Dim lManualPos As String
+        Dim lFuturePos As String
+        Dim lFriendsUsr As String
+        Dim lUnknownUsr As String
         Dim lIdeMesg As Byte
 
         If SRVconnect = 1 Then
-            lOut2 = 0
-            MG_SRV.S_LeggeOpzioni(pSession, lOut1, lOut2, lOutstr2, lOutstr7, lOutstr6, lOutstr3, lOutstr4, lOutstr5, lIdeMesg)
+            MG_SRV.S_LeggeOpzioni(pSession, lUmis, lRange, lDisconnUsr, lUnknownUsr, lFriendsUsr, lGpsPos, lManualPos, lFuturePos, lIdeMesg)
 
             Select Case lIdeMesg
                 Case 1
-                    If lOut1 = "K" Then
+                    If lUmis = "K" Then
                         OPZMeasUnit.SelectedItem = "Km"
                     Else
                         OPZMeasUnit.SelectedItem = "Miles"
                     End If
 
-                    Me.OPZMaxRangeScan.Text = CStr(lOut2)
+                    Me.OPZMaxRangeScan.Text = CStr(lRange)
 
-                    If lOutstr2 = "N" Then
+                    If lDisconnUsr = "N" Then
                         OpzDisconnUSR.CheckState = CheckState.Unchecked
                     Else
                         OpzDisconnUSR.CheckState = CheckState.Checked
                     End If
 
-                    If lOutstr7 = "N" Then
+                    If lUnknownUsr = "N" Then
                         OpzUnknUSR.CheckState = CheckState.Unchecked
                     Else
                         OpzUnknUSR.CheckState = CheckState.Checked
                     End If
 
-                    If lOutstr6 = "N" Then
+                    If lFriendsUsr = "N" Then
                         OpzFriendsUSR.CheckState = CheckState.Unchecked
                     Else
                         OpzFriendsUSR.CheckState = CheckState.Checked
                     End If
 
-                    If lOutstr3 = "N" Then
+                    If lGpsPos = "N" Then
                         OpzGPSpos.CheckState = CheckState.Unchecked
                     Else
                         OpzGPSpos.CheckState = CheckState.Checked
                     End If
 
-                    If lOutstr4 = "N" Then
+                    If lManualPos = "N" Then
                         OpzMANpos.CheckState = CheckState.Unchecked
                     Else
                         OpzMANpos.CheckState = CheckState.Checked
                     End If
 
-                    If lOutstr5 = "N" Then
+                    If lFuturePos = "N" Then
                         OpzFUTpos.CheckState = CheckState.Unchecked
                     Else
                         OpzFUTpos.CheckState = CheckState.Checked
                     End If
 
                     'Aggiorno le variabili globali
-                    Aggiorna_Global_opzioni(lOut1, lOut2)
+                    Aggiorna_Global_opzioni(lUmis, lRange)
 
                 Case Else
                     lMessaggio = "Server busy, your local preferences has been resetted to default"
