@@ -499,16 +499,16 @@ Partial Public Class Form1
     End Sub
 
     Public Shared Sub RichiediAutorizzazione(ByVal UsID As String, ByRef UsRelTyp As String)
-        Dim lMsgRet As String
+        Dim lMsgRet As DialogResult
         Dim lNewAut As String
         Dim lIdeMesg As Byte
         If SRVconnect Then
             If UsRelTyp <> "R" And UsRelTyp <> "C" Then
-                lMsgRet = CStr(MessageBox.Show("You are requesting authorization to see this user position. Will you also permit that this user can see your position?", APPNAME, MessageBoxButtons.YesNoCancel, MessageBoxIcon.Question))
+                lMsgRet = MessageBox.Show("You are requesting authorization to see this user position. Will you also permit that this user can see your position?", APPNAME, MessageBoxButtons.YesNoCancel, MessageBoxIcon.Question)
                 lNewAut = ""
-                If CDbl(lMsgRet) = 6 Then
+                If lMsgRet = DialogResult.Yes Then
                     lNewAut = "B"
-                ElseIf CDbl(lMsgRet) = 7 Then
+                ElseIf lMsgRet = DialogResult.No Then
                     lNewAut = "N"
                 End If
 
