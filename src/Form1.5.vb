@@ -114,7 +114,7 @@ Partial Public Class Form1
         End If
     End Sub
 
-    Private Sub Contacts_click(ByVal sender As Object, ByVal e As System.EventArgs) Handles TabControl1.SelectedIndexChanged
+    Private Sub TabControl1_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles TabControl1.SelectedIndexChanged
         '>>> Legge i contatti se e solo se è stato connesso
         If UID <> "" Then
             If TabControl1.SelectedIndex = 3 And pContacts1st = 0 Then
