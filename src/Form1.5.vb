@@ -356,7 +356,6 @@ Partial Public Class Form1
     End Function
 
     Private Sub ReadPOIFile()
-        Dim lDex As String
         Dim lLat As Double
         Dim lLon As Double
 
@@ -431,9 +430,8 @@ Partial Public Class Form1
     Private Sub WritePOIFile()
         Dim lDex As String
         Dim rec_index As Integer
-        Dim str_len As Integer
-        Dim efff_dex_str_len As Integer
-        Dim str_txt As String
+        Dim char_index As Integer
+        Dim rec_len As Integer
         Dim char_ As Char
         Dim clat As Integer
         Dim clon As Integer
@@ -446,25 +444,25 @@ Partial Public Class Form1
         If ofile.ShowDialog() = DialogResult.OK Then
             Try
                 outputStream = New IO.FileStream(ofile.FileName, IO.FileMode.Create)
-                'Una descrizione scritta un byte per carattere (Windows-1252), come conta efff_dex_str_len
+                'Una descrizione scritta un byte per carattere (Windows-1252), come conta rec_len
                 downstream = New IO.BinaryWriter(outputStream, System.Text.Encoding.GetEncoding(1252))
                 For rec_index = 1 To pFaPos.Rows.Count
                     lDex = Trim(Mid(CStr(Me.FavPosGrid.Item(rec_index - 1, 0)), 1, 30))
-                    efff_dex_str_len = 13 + Len(lDex)
+                    rec_len = 13 + Len(lDex)
 
                     clat = CInt(CDec(Me.FavPosGrid.Item(rec_index - 1, 1) * 100000))
                     clon = CInt(CDec(Me.FavPosGrid.Item(rec_index - 1, 2) * 100000))
 
                     downstream.Write(CByte(2)) 'MENTRE PER LA RUBRICA LO STATUS DOVREBBE ESSERE 2 E NON 3 ERRORE CORRETTO 29-07-2006
 
-                    downstream.Write(efff_dex_str_len)
+                    downstream.Write(rec_len)
                     downstream.Write(clon)
                     downstream.Write(clat)
-                    For str_len = 1 To Len(lDex)
-                        char_ = lDex.Chars(str_len - 1)
+                    For char_index = 1 To Len(lDex)
+                        char_ = lDex.Chars(char_index - 1)
                         'NB: quando si carica il database RUBRICA KB dexchar si deve fermare a 200. questo deve essere conntrollato eliminando gli spazi iniziali e finali
                         downstream.Write(char_)
-                    Next str_len
+                    Next char_index
                 Next rec_index
             Catch e As Exception
                 MessageBox.Show("Local data can not be written:" & ofile.FileName, Me.APPNAME, MessageBoxButtons.OK, MessageBoxIcon.Error)
