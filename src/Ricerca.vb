@@ -41,7 +41,7 @@ Public Class Ricerca
         Dim pRicCallMe, pRicAuth As String
         ' 104 = 10 + 30 + 30 + 30 + 4, the length of one record in the response.
         Dim lLunghezzaStringaEL As Byte = 104, xRespRic As String
-        Dim lStepX As String
+        Dim lRecord As String
 
         'svuoto il dataset dei risultati della ricerca
         ' Unbound while it changes, as Form1.CambiaLista does.
@@ -71,17 +71,17 @@ Public Class Ricerca
             ' Each record is fixed width: IntID in characters 1-10, ID in 11-40, Town in 41-70,
             ' Country in 71-100, then four one-character flags: Conn, Rel, MyAuth and Blocked. For
             ' example, a 208-character response gives two rows.
-            lStepX = Mid(xRespRic, 1, lLunghezzaStringaEL)
+            lRecord = Mid(xRespRic, 1, lLunghezzaStringaEL)
 
             pResRec = pRes.NewRow
-            pResRec.Item(pResIntID) = Trim(Mid(lStepX, 1, 10))
-            pResRec.Item(pResID) = Trim(Mid(lStepX, 11, 30))
-            pResRec.Item(pResCitta) = Trim(Mid(lStepX, 41, 30))
-            pResRec.Item(pResStato) = Trim(Mid(lStepX, 71, 30))
-            pResRec.Item(pResConnSt) = Trim(Mid(lStepX, 101, 1))
-            pResRec.Item(pResRelTyp) = Trim(Mid(lStepX, 102, 1))
-            pResRec.Item(pResMyAuth) = Trim(Mid(lStepX, 103, 1))
-            pResRec.Item(pResBlock) = Trim(Mid(lStepX, 104, 1))
+            pResRec.Item(pResIntID) = Trim(Mid(lRecord, 1, 10))
+            pResRec.Item(pResID) = Trim(Mid(lRecord, 11, 30))
+            pResRec.Item(pResCitta) = Trim(Mid(lRecord, 41, 30))
+            pResRec.Item(pResStato) = Trim(Mid(lRecord, 71, 30))
+            pResRec.Item(pResConnSt) = Trim(Mid(lRecord, 101, 1))
+            pResRec.Item(pResRelTyp) = Trim(Mid(lRecord, 102, 1))
+            pResRec.Item(pResMyAuth) = Trim(Mid(lRecord, 103, 1))
+            pResRec.Item(pResBlock) = Trim(Mid(lRecord, 104, 1))
             pRes.Rows.Add(pResRec)
 
             'preparo il record successivo
