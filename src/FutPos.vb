@@ -60,9 +60,8 @@ Partial Public Class FutPos
     Dim pSetPos As New SetPosizione
 #Region "Salva future Posizioni"
     Private Sub OkBTN_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OkBTN.Click
-        Dim uu As DateTime
-        Dim uuFine As DateTime
-        Dim luu As String
+        Dim stDateTime As DateTime
+        Dim enDateTime As DateTime
         Dim Rslt As Byte
         Dim stTime, stDate As String
         Dim enTime, enDate As String
@@ -101,14 +100,13 @@ Partial Public Class FutPos
                     Try
                         ' The text is converted with the current culture. Day 5, month 3 becomes
                         ' "0503" followed by the four-digit year, and 9:07 becomes "0907".
-                        uu = DtStart.Text
-                        luu = uu.Day.ToString.PadLeft(2, "0")
+                        stDateTime = DtStart.Text
+                        stDate = stDateTime.Day.ToString.PadLeft(2, "0")
 
-                        luu = luu & uu.Month.ToString.PadLeft(2, "0")
-                        stDate = luu & uu.Year.ToString.PadLeft(4, "0")
-                        luu = uu.Hour.ToString.PadLeft(2, "0")
+                        stDate = stDate & stDateTime.Month.ToString.PadLeft(2, "0")
+                        stDate = stDate & stDateTime.Year.ToString.PadLeft(4, "0")
 
-                        stTime = luu & uu.Minute.ToString.PadLeft(2, "0")
+                        stTime = stDateTime.Hour.ToString.PadLeft(2, "0") & stDateTime.Minute.ToString.PadLeft(2, "0")
 
                     Catch
                         stDate = "00000000"
@@ -129,12 +127,11 @@ Partial Public Class FutPos
                         enTime = "0000"
                     Else
                         Try
-                            uuFine = DtEnd.Text
-                            enDate = uuFine.Day.ToString.PadLeft(2, "0")
-                            enDate = enDate & uuFine.Month.ToString.PadLeft(2, "0")
-                            enDate = enDate & uuFine.Year.ToString.PadLeft(4, "0")
-                            luu = uuFine.Hour.ToString.PadLeft(2, "0")
-                            enTime = luu & uuFine.Minute.ToString.PadLeft(2, "0")
+                            enDateTime = DtEnd.Text
+                            enDate = enDateTime.Day.ToString.PadLeft(2, "0")
+                            enDate = enDate & enDateTime.Month.ToString.PadLeft(2, "0")
+                            enDate = enDate & enDateTime.Year.ToString.PadLeft(4, "0")
+                            enTime = enDateTime.Hour.ToString.PadLeft(2, "0") & enDateTime.Minute.ToString.PadLeft(2, "0")
 
                         Catch
                             enDate = "00000000"
@@ -158,8 +155,8 @@ Partial Public Class FutPos
                         MessageBox.Show("Server updated", Form1.APPNAME, MessageBoxButtons.OK, MessageBoxIcon.Exclamation, MessageBoxDefaultButton.Button1)
                         Form1.fupLAT = lalat
                         Form1.fupLON = lallon
-                        Form1.fupStartTime = uu
-                        Form1.fupEndTime = uuFine
+                        Form1.fupStartTime = stDateTime
+                        Form1.fupEndTime = enDateTime
                         ' Only a new position (mode 1) is flagged as added, not an edit.
                         If Form1.fupHoF = 1 Then
                             Form1.fupAdded = 1
