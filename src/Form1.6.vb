@@ -44,15 +44,15 @@ Partial Public Class Form1
             Dim sc As String
             Dim cal As Double
             ' cal is the search range (in the user's unit, pUmis) as an angle in radians, with
-            ' 6368 km as the earth radius. That angle is scaled to 120 px, half of the 240 px map.
-            ' Example: pRange 10 km gives cal ≈ 0.00157 rad, and a user 0.045° ahead lands 60 px
-            ' from the centre.
+            ' SetPosizione.RaggioTerra (6368 km) as the earth radius. That angle is scaled to 120 px,
+            ' half of the 240 px map. Example: pRange 10 km gives cal ≈ 0.00157 rad, and a user
+            ' 0.045° ahead lands 60 px from the centre.
             If pUmis = "M" Then
                 sc = pRange.ToString("F") & "mi"
-                cal = ((pRange * 1.609) / 6368)
+                cal = ((pRange * 1.609) / SetPosizione.RaggioTerra)
             Else
                 sc = pRange.ToString("F") & "km"
-                cal = (pRange / 6368)
+                cal = (pRange / SetPosizione.RaggioTerra)
             End If
             gi.DrawString(sc, cFont, aBrushG, 165, 0)
 

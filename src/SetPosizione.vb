@@ -6,7 +6,7 @@ Imports System.Math
 Public Class SetPosizione
 
     ' Earth radius in km, the one the Map uses.
-    Private Const RaggioTerra As Double = 6368
+    Friend Const RaggioTerra As Double = 6368
 
     ''' <summary>
     ''' The box of dist (in the user's unit, Form1.pUmis: K km, M miles) around lat/lon, in degrees.
